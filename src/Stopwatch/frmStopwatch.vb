@@ -94,7 +94,7 @@ Public Class frmStopwatch
 
             'Adds the total time watch has been stooped
             StoppedTime = CInt(StoppedTime + _
-               DateDiff(Second, StopTime, Now, _
+               DateDiff(DateInterval.Second, StopTime, Now, _
                Microsoft.VisualBasic.FirstDayOfWeek.Sunday, _
                Microsoft.VisualBasic.FirstWeekOfYear.Jan1))
 
@@ -162,7 +162,7 @@ Public Class frmStopwatch
         CurrentTime = Now
 
         'Calculate total time since timer was started
-        TotalTime = CInt(DateDiff(Second, StartTime, CurrentTime, _
+        TotalTime = CInt(DateDiff(DateInterval.Second, StartTime, CurrentTime, _
           Microsoft.VisualBasic.FirstDayOfWeek.Sunday, _
           Microsoft.VisualBasic.FirstWeekOfYear.Jan1))
 
