@@ -81,6 +81,7 @@ Partial Class Form1
         '
         'Timer1
         '
+        Me.Timer1.Interval = 1000
         '
         'Timer2
         '

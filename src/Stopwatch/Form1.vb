@@ -105,6 +105,7 @@ Public Class Form1
     End Sub
 
     Private Sub btncopy_Click(sender As System.Object, e As System.EventArgs) Handles btncopy.Click
+        copy = RichTextBox1.Text
         Clipboard.SetText(copy)
     End Sub
 

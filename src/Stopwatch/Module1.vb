@@ -5,5 +5,9 @@ Module Module1
     ''' </summary>
     Public k As Point, n As Integer
     Public copy As String
+
+    Sub Main()
+        Form1.ShowDialog()
+    End Sub
 End Module
 End Namespace
