@@ -1,0 +1,59 @@
+using System;
+using System.Threading;
+using System.Threading.Tasks;
+using Android.Widget;
+using StopWatch;
+using Xunit;
+
+// Waits with Task.Delay so that no test holds a pool thread that the activity's timer needs.
+public class MainActivityTests
+{
+    readonly TextView display;
+    readonly Button startStop;
+    readonly Button reset;
+
+    public MainActivityTests()
+    {
+        var activity = Host.LaunchMain();
+        display = activity.FindViewById<TextView>(Resource.Id.textView1);
+        startStop = activity.FindViewById<Button>(Resource.Id.button1);
+        reset = activity.FindViewById<Button>(Resource.Id.button2);
+        // No one taps within the first millisecond: the startup tick draws zero and stops first.
+        Thread.Sleep(200);
+    }
+
+    async Task<TimeSpan> RunFor(int ms)
+    {
+        startStop.PerformClick();
+        await Task.Delay(ms);
+        startStop.PerformClick();
+        return TimeSpan.ParseExact(display.Text, @"hh\:mm\:ss\.fff", null);
+    }
+
+    [Fact]
+    public async Task StartThenStopShowsTheTimeBetweenAndEnablesReset()
+    {
+        var shown = await RunFor(300);
+        Assert.InRange(shown.TotalMilliseconds, 200, 1000);
+        Assert.Equal("スタート", startStop.Text);
+        Assert.True(reset.Enabled);
+    }
+
+    [Fact]
+    public async Task SecondStartCarriesOnFromTheStoppedTime()
+    {
+        var first = await RunFor(300);
+        var second = await RunFor(300);
+        Assert.InRange((second - first).TotalMilliseconds, 200, 1000);
+    }
+
+    [Fact]
+    public async Task ResetZeroesTheDisplayAndTheCarriedTime()
+    {
+        await RunFor(500);
+        reset.PerformClick();
+        Assert.Equal("00:00:00.000", display.Text);
+        Assert.False(reset.Enabled);
+        Assert.InRange((await RunFor(100)).TotalMilliseconds, 1, 400);
+    }
+}
