@@ -19,6 +19,7 @@ namespace TimerStopWatch
 
         public static void Buy()
         {
+            new MarketplaceDetailTask().Show();
         }
 
         public static string GetMemoryUsage()

@@ -63,7 +63,7 @@ namespace TimerStopWatch
             this.stopwatchTimer.Interval = new TimeSpan(0, 0, 0, 0, 100);
             this.stopwatchTimer.Tick += new EventHandler(this.stopwatchTimer_Tick);
             music = new XNAPlayMusic();
-
+            music.Load();
         }
 
         void _mul_SelectedIndexEvent(object sender, EventArgs e)
@@ -90,6 +90,24 @@ namespace TimerStopWatch
         private void btnreset_Click(object sender, RoutedEventArgs e)
         {
             Reset(false);
+        }
+
+        /// <summary>
+        /// Starts the countdown from the wheels; StartTimer2 is the set time, in the wheels'
+        /// encoding that timer_Tick reads back.
+        /// </summary>
+        private void btnStart_Click(object sender, RoutedEventArgs e)
+        {
+            if (CheckTrial())
+            {
+                Lock();
+                HR = Th.SelectedIndex;
+                Min = Tm.SelectedIndex;
+                Sec = TS.SelectedIndex;
+                StartTimer2 = new TimeSpan(12 - HR, 59 - Min, 59 - Sec);
+                TimerStartTime = DateTime.Now;
+                this.timer.Start();
+            }
         }
 
         private void btnspReset_Click(object sender, RoutedEventArgs e)
@@ -213,8 +231,13 @@ namespace TimerStopWatch
         {
             if (e.Item.Header.ToString() == "Timer")
             {
-                if (_HR == null) return;
-
+                if (_HR == null)
+                {
+                    _HR = VisualTreeHelper.GetChild(lbHR, 0) as ScrollViewer;
+                    _Min = VisualTreeHelper.GetChild(lbMin, 0) as ScrollViewer;
+                    _Sec = VisualTreeHelper.GetChild(lbSec, 0) as ScrollViewer;
+                    Reset(true);
+                }
             }
             else if (e.Item.Header.ToString() == "Multi-Timer")
             {
@@ -282,8 +305,13 @@ namespace TimerStopWatch
         }
         private void ResetMulti(bool Load)
         {
-
-
+            _multi = VisualTreeHelper.GetChild(lbMulti, 0) as ScrollViewer;
+            _mul = Interaction.GetBehaviors(_multi)[0] as TimerSeter;
+            _mul.SelectedIndexEvent += _mul_SelectedIndexEvent;
+            if (Load)
+            {
+                _mul.SetPos(Multi, 0);
+            }
         }
 
         private void SPReset()

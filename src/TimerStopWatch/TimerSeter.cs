@@ -24,7 +24,7 @@ namespace TimerStopWatch
         public static readonly DependencyProperty VerticalOffsetProperty = DependencyProperty.Register(
     "VerticalOffset", typeof(double), typeof(TimerSeter), new PropertyMetadata(new PropertyChangedCallback(setter)));
 
-        private EventHandler<EventArgs> SelectedIndexEvent;
+        public event EventHandler<EventArgs> SelectedIndexEvent;
         public DispatcherTimer setterTimer;
         private DispatcherTimer tHr;
 
