@@ -10,6 +10,12 @@ Friend Module Driver
         Loop
     End Sub
 
+    Function Shown(Of T As {Form, New})() As T
+        Dim f As New T()
+        f.Show()
+        Return f
+    End Function
+
     Function Ctl(ByVal f As Form, ByVal name As String) As Control
         Return f.Controls(name)
     End Function

@@ -1,10 +1,4 @@
 Public Class Form1Tests
-    Private Shared Function Shown() As Form1
-        Dim f As New Form1()
-        f.Show()
-        Return f
-    End Function
-
     Private Shared Sub Mouse(ByVal f As Form, ByVal handler As String, ByVal x As Integer, ByVal y As Integer)
         GetType(Control).GetMethod(handler, BindingFlags.Instance Or BindingFlags.NonPublic) _
             .Invoke(f, New Object() {New MouseEventArgs(MouseButtons.Left, 1, x, y, 0)})
@@ -12,7 +6,7 @@ Public Class Form1Tests
 
     <Fact>
     Public Sub StartCountsOneSecondPerSecondAndStopHalts()
-        Using f = Shown()
+        Using f = Shown(Of Form1)()
             Click(f, "btnstrtstp")
             Pump(1400)
             Assert.Equal("00:00:01", Ctl(f, "lblcnt").Text)
@@ -24,8 +18,20 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
+    Public Sub TheCountCarriesSecondsIntoMinutesAndMinutesIntoHours()
+        Using f = Shown(Of Form1)()
+            Dim tick = GetType(Timer).GetMethod("OnTick", BindingFlags.Instance Or BindingFlags.NonPublic)
+            Dim timer1 = GetType(Form1).GetField("_Timer1", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f)
+            For i = 1 To 3661
+                tick.Invoke(timer1, New Object() {EventArgs.Empty})
+            Next
+            Assert.Equal("01:01:01", Ctl(f, "lblcnt").Text)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub LapAddsTheCountAndTheTimeOfDay()
-        Using f = Shown()
+        Using f = Shown(Of Form1)()
             Click(f, "btnstrtstp")
             Pump(1400)
             Dim before = CStr(Date.Now)
@@ -39,7 +45,7 @@ Public Class Form1Tests
 
     <Fact>
     Public Sub CopyPutsTheLapsOnTheClipboard()
-        Using f = Shown()
+        Using f = Shown(Of Form1)()
             Click(f, "btnlap")
             Click(f, "btncopy")
             Assert.Equal(Ctl(f, "RichTextBox1").Text, Clipboard.GetText())
@@ -49,7 +55,7 @@ Public Class Form1Tests
 
     <Fact>
     Public Sub ClearEmptiesTheLapsWhileTheCountGoesOn()
-        Using f = Shown()
+        Using f = Shown(Of Form1)()
             Click(f, "btnstrtstp")
             Click(f, "btnlap")
             Click(f, "btnclr")
@@ -61,7 +67,7 @@ Public Class Form1Tests
 
     <Fact>
     Public Sub DragMovesTheWindowUntilTheButtonIsReleased()
-        Using f = Shown()
+        Using f = Shown(Of Form1)()
             Mouse(f, "OnMouseDown", 40, 10)
             Cursor.Position = New Point(300, 200)
             Pump(400)

@@ -1,13 +1,7 @@
 Public Class frmStopwatchTests
-    Private Shared Function Shown() As frmStopwatch
-        Dim f As New frmStopwatch()
-        f.Show()
-        Return f
-    End Function
-
     <Fact>
     Public Sub StartCountsUpAndDisablesExit()
-        Using f = Shown()
+        Using f = Shown(Of frmStopwatch)()
             Click(f, "btnStartStop")
             Pump(2500)
             Assert.Equal("00:00:02", Ctl(f, "lblRunning").Text)
@@ -19,7 +13,7 @@ Public Class frmStopwatchTests
 
     <Fact>
     Public Sub StopPausesAndOffersRestartResetExit()
-        Using f = Shown()
+        Using f = Shown(Of frmStopwatch)()
             Click(f, "btnStartStop")
             Pump(1300)
             Click(f, "btnStartStop")
@@ -33,7 +27,7 @@ Public Class frmStopwatchTests
 
     <Fact>
     Public Sub RestartLeavesThePauseOutOfRunningOnly()
-        Using f = Shown()
+        Using f = Shown(Of frmStopwatch)()
             Click(f, "btnStartStop")
             Pump(1200)
             Click(f, "btnStartStop")
@@ -51,7 +45,7 @@ Public Class frmStopwatchTests
 
     <Fact>
     Public Sub ResetZeroesAndTheNextStartTakesOffNoOldPause()
-        Using f = Shown()
+        Using f = Shown(Of frmStopwatch)()
             Click(f, "btnStartStop")
             Pump(1200)
             Click(f, "btnStartStop")
