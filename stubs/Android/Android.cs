@@ -107,7 +107,7 @@ namespace Android.Views
 
     public class Window
     {
-        public WindowManagerFlags Flags { get; private set; }
+        internal WindowManagerFlags Flags { get; private set; }
 
         public void AddFlags(WindowManagerFlags flags)
         {
