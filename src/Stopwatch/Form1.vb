@@ -59,8 +59,7 @@ Public Class Form1
     Private Sub btnlap_Click(sender As System.Object, e As System.EventArgs) Handles btnlap.Click
         Dim str As String = lblcnt.Text + vbCrLf
         RichTextBox1.AppendText(str)
-        ' No line break follows the timestamp, so the next lap's count starts on the same line.
-        RichTextBox1.AppendText(Date.Now)
+        RichTextBox1.AppendText(Date.Now & vbCrLf)
     End Sub
     ''' <summary>
     ''' Shared, so it sets TopMost on the default Form1 instance, not on Me.

@@ -36,10 +36,13 @@ Public Class Form1Tests
             Pump(1400)
             Dim before = CStr(Date.Now)
             Click(f, "btnlap")
+            Click(f, "btnlap")
             Dim after = CStr(Date.Now)
-            Dim laps = Ctl(f, "RichTextBox1").Text
-            Assert.StartsWith("00:00:01", laps)
-            Assert.True(laps.EndsWith(before) OrElse laps.EndsWith(after), laps)
+            Dim laps = CType(Ctl(f, "RichTextBox1"), RichTextBox).Lines
+            Assert.Equal("00:00:01", laps(0))
+            Assert.True(laps(1) = before OrElse laps(1) = after, laps(1))
+            Assert.Equal("00:00:01", laps(2))
+            Assert.True(laps(3) = before OrElse laps(3) = after, laps(3))
         End Using
     End Sub
 
