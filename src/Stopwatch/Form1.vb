@@ -79,7 +79,7 @@ Public Class Form1
         Me.Left = k.X - n
         Me.Top = k.Y - 5
         If Cursor.Current = Windows.Forms.Cursors.HSplit Then
-            If MouseButtons.Right = True Then
+            If (MouseButtons And MouseButtons.Right) = MouseButtons.Right Then
                 Timer2.Enabled = False
                 Me.Close()
             End If
@@ -105,7 +105,7 @@ Public Class Form1
 
     Private Sub btncopy_Click(sender As System.Object, e As System.EventArgs) Handles btncopy.Click
         copy = RichTextBox1.Text
-        Clipboard.SetText(copy)
+        If copy <> "" Then Clipboard.SetText(copy)
     End Sub
 
     ''' <summary>

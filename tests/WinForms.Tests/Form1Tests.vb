@@ -49,6 +49,7 @@ Public Class Form1Tests
     <Fact>
     Public Sub CopyPutsTheLapsOnTheClipboard()
         Using f = Shown(Of Form1)()
+            Click(f, "btncopy")
             Click(f, "btnlap")
             Click(f, "btncopy")
             Assert.Equal(Ctl(f, "RichTextBox1").Text, Clipboard.GetText())
