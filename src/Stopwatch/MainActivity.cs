@@ -34,6 +34,8 @@ namespace StopWatch
 
             timer.Elapsed += (sender, e) =>
             {
+                // Ticks and taps take turns, so a tap never sees a tick half done.
+                lock (timer)
                 if (timer.Enabled)
                 {
                     // startDateTime stays default until Start is first pressed, so the tick from
@@ -63,6 +65,7 @@ namespace StopWatch
             {
                 // Run state is read from the button label, so both labels must match these
                 // literals.
+                lock (timer)
                 if (button1.Text == "スタート")
                 {
                     startDateTime = DateTime.Now;
@@ -94,6 +97,12 @@ namespace StopWatch
 
             // Lets the first tick draw the zero display.
             timer.Enabled = true;
+        }
+
+        protected override void OnDestroy()
+        {
+            timer.Dispose();
+            base.OnDestroy();
         }
     }
 }

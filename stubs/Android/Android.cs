@@ -2,9 +2,12 @@
 // activity runs on .NET here. It is not Android: there is no screen, only views made from the
 // layout file and driven by Host.cs.
 using System;
+using System.Collections.Concurrent;
 using System.Collections.Generic;
 using System.IO;
 using System.Linq;
+using System.Threading;
+using System.Threading.Tasks;
 using System.Xml.Linq;
 using Android.OS;
 using Android.Views;
@@ -22,8 +25,27 @@ namespace Android.App
 
     public class Activity
     {
-        // Taps and RunOnUiThread actions run one at a time, as on Android's one UI thread.
-        internal static readonly object UiLock = new object();
+        // Android's one UI thread: OnCreate, OnDestroy, taps and RunOnUiThread actions run on it
+        // one at a time, in the order they come.
+        static readonly BlockingCollection<Action> UiQueue = new BlockingCollection<Action>();
+        static readonly Thread UiThread = new Thread(() =>
+        {
+            foreach (var action in UiQueue.GetConsumingEnumerable())
+                action();
+        }) { IsBackground = true };
+
+        static Activity()
+        {
+            UiThread.Start();
+        }
+
+        // Runs the action on the UI thread and waits until it is done, as a tap is handled.
+        internal static void OnUiThread(Action action)
+        {
+            var task = new Task(action);
+            UiQueue.Add(task.RunSynchronously);
+            task.GetAwaiter().GetResult();
+        }
 
         internal readonly Dictionary<int, View> Views = new Dictionary<int, View>();
 
@@ -33,12 +55,19 @@ namespace Android.App
         {
         }
 
+        protected virtual void OnDestroy()
+        {
+        }
+
         internal void Create()
         {
-            lock (UiLock)
-            {
-                OnCreate(null);
-            }
+            OnUiThread(() => OnCreate(null));
+        }
+
+        // What the device does when the activity goes, e.g. to be made anew on rotation.
+        internal void Destroy()
+        {
+            OnUiThread(OnDestroy);
         }
 
         // The app's Resource class (beside the activity) names each id; aapt would have made it.
@@ -69,12 +98,13 @@ namespace Android.App
             return Views.TryGetValue(id, out view) ? (T)view : null;
         }
 
+        // Runs the action at once on the UI thread; from any other thread it is queued.
         public void RunOnUiThread(Action action)
         {
-            lock (UiLock)
-            {
+            if (Thread.CurrentThread == UiThread)
                 action();
-            }
+            else
+                UiQueue.Add(action);
         }
     }
 }
@@ -136,10 +166,7 @@ namespace Android.Widget
 
         public bool PerformClick()
         {
-            lock (App.Activity.UiLock)
-            {
-                Click?.Invoke(this, EventArgs.Empty);
-            }
+            App.Activity.OnUiThread(() => Click?.Invoke(this, EventArgs.Empty));
             return true;
         }
     }

@@ -1,6 +1,7 @@
 // Stand-in host for the Android stand-in: does what the device does for this app and no more.
 // It launches the activity marked [Activity(MainLauncher = true)], then reads view ids (button1,
-// button2) from standard input as taps and prints the views after each.
+// button2) from standard input as taps and prints the views after each; at the input's end the
+// activity is destroyed.
 using System;
 using System.Linq;
 using System.Reflection;
@@ -34,14 +35,15 @@ public static class Host
                 button.PerformClick();
             Print(activity);
         }
+        activity.Destroy();
     }
 
     static void Print(Activity activity)
     {
-        lock (Activity.UiLock)
+        Activity.OnUiThread(() =>
         {
             foreach (TextView view in activity.Views.Values)
                 Console.WriteLine("{0}: {1}{2}", view.Name, view.Text, view.Enabled ? "" : " (disabled)");
-        }
+        });
     }
 }

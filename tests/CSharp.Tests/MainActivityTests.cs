@@ -1,6 +1,6 @@
 using System;
-using System.Threading;
 using System.Threading.Tasks;
+using Android.App;
 using Android.Widget;
 using StopWatch;
 using Xunit;
@@ -8,18 +8,18 @@ using Xunit;
 // Waits with Task.Delay so that no test holds a pool thread that the activity's timer needs.
 public class MainActivityTests
 {
+    readonly Activity activity;
     readonly TextView display;
     readonly Button startStop;
     readonly Button reset;
 
+    // The first tap comes at once, racing the startup tick that turns the timer off.
     public MainActivityTests()
     {
-        var activity = Host.LaunchMain();
+        activity = Host.LaunchMain();
         display = activity.FindViewById<TextView>(Resource.Id.textView1);
         startStop = activity.FindViewById<Button>(Resource.Id.button1);
         reset = activity.FindViewById<Button>(Resource.Id.button2);
-        // No one taps within the first millisecond: the startup tick draws zero and stops first.
-        Thread.Sleep(200);
     }
 
     async Task<TimeSpan> RunFor(int ms)
@@ -55,5 +55,17 @@ public class MainActivityTests
         Assert.Equal("00:00:00.000", display.Text);
         Assert.False(reset.Enabled);
         Assert.InRange((await RunFor(100)).TotalMilliseconds, 1, 400);
+    }
+
+    [Fact]
+    public async Task DestroyStopsTheRunningTimer()
+    {
+        startStop.PerformClick();
+        await Task.Delay(100);
+        activity.Destroy();
+        await Task.Delay(50);
+        string shown = display.Text;
+        await Task.Delay(200);
+        Assert.Equal(shown, display.Text);
     }
 }
