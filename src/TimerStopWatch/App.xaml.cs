@@ -147,13 +147,15 @@ namespace TimerStopWatch
             string Message = null;
             try
             {
-                IsolatedStorageFile store = IsolatedStorageFile.GetUserStoreForApplication();
-                if (store.FileExists(isoFileName))
+                using (IsolatedStorageFile store = IsolatedStorageFile.GetUserStoreForApplication())
                 {
-                    using (var isoFileStream = store.OpenFile(isoFileName, FileMode.Open, FileAccess.Read))
-                    using (var isoFileReader = new StreamReader(isoFileStream))
+                    if (store.FileExists(isoFileName))
                     {
-                        Message = isoFileReader.ReadLine();
+                        using (var isoFileStream = store.OpenFile(isoFileName, FileMode.Open, FileAccess.Read))
+                        using (var isoFileReader = new StreamReader(isoFileStream))
+                        {
+                            Message = isoFileReader.ReadLine();
+                        }
                     }
                 }
                 return Message;

@@ -278,11 +278,11 @@ namespace TimerStopWatch
                 TS.SetPos(Sec, 0);
                 Tm.SetPos(Min, 0);
                 Th.SetPos(HR, 0);
-                VisualStateManager.GoToState(this, AppResources.Stop, true);
+                VisualStateManager.GoToState(this, "Stopped", true);
             }
             else
             {
-                VisualStateManager.GoToState(this, AppResources.Stop, true);
+                VisualStateManager.GoToState(this, "Stopped", true);
                 // The behaviors are looked up each time because the scroll viewers are reached
                 // through the visual tree and may not exist until the pivot item has loaded.
                 TS = Interaction.GetBehaviors(_Sec)[0] as TimerSeter;
@@ -369,7 +369,7 @@ namespace TimerStopWatch
             {
                 this.stopwatchTimer.Stop();
                 VisualStateManager.GoToState(this, "SpStop", true);
-                (btnspStart).Content = "Start";
+                (btnspStart).Content = AppResources.Start;
             }
 
         }

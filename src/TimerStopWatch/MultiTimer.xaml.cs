@@ -39,6 +39,11 @@ namespace TimerStopWatch
 
         private void MultiTimer_Loaded(object sender, RoutedEventArgs e)
         {
+            // Loaded comes again after navigation; the timer made the first time keeps running.
+            if (stopwatchTimer != null)
+            {
+                return;
+            }
             stopwatchTimer = new DispatcherTimer();
             // Display updates every 100 ms, the precision of the tenths digit.
             stopwatchTimer.Interval = new TimeSpan(0, 0, 0, 0, 100);

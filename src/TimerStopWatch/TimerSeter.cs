@@ -104,6 +104,12 @@ namespace TimerStopWatch
 
         protected override void OnDetaching()
         {
+            tHr.Stop();
+            setterTimer.Stop();
+            AssociatedObject.MouseLeftButtonDown -= new MouseButtonEventHandler(AssociatedObject_MouseLeftButtonDown);
+            AssociatedObject.MouseLeftButtonUp -= new MouseButtonEventHandler(AssociatedObject_MouseLeftButtonUp);
+            AssociatedObject.ManipulationStarted -= new EventHandler<ManipulationStartedEventArgs>(_HR_ManipulationStarted);
+            AssociatedObject.ManipulationCompleted -= new EventHandler<ManipulationCompletedEventArgs>(AssociatedObject_ManipulationCompleted);
             base.OnDetaching();
         }
 
@@ -159,6 +165,7 @@ namespace TimerStopWatch
                 {
                     (parent as ListBox).SelectedIndex = SelectedIndex + 1;
                 }
+                return;
             }
 
             // Moves 9% of the remaining distance each 8 ms tick, so 100 px away moves 9 px, then

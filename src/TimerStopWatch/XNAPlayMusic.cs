@@ -76,7 +76,10 @@ namespace TimerStopWatch
             try
             {
                 StreamResourceInfo sri = Application.GetResourceStream(new Uri(SoundFilePath, UriKind.Relative));
-                Sound = SoundEffect.FromStream(sri.Stream);
+                using (var stream = sri.Stream)
+                {
+                    Sound = SoundEffect.FromStream(stream);
+                }
             }
             catch (NullReferenceException)
             {
