@@ -93,10 +93,7 @@ Public Class frmStopwatch
             timDisplay.Enabled = True
 
             'Adds the total time watch has been stooped
-            StoppedTime = CInt(StoppedTime + _
-               DateDiff(DateInterval.Second, StopTime, Now, _
-               Microsoft.VisualBasic.FirstDayOfWeek.Sunday, _
-               Microsoft.VisualBasic.FirstWeekOfYear.Jan1))
+            StoppedTime = CInt(StoppedTime + DateDiff(DateInterval.Second, StopTime, Now))
 
             'Change the stopwatch button to stop
             btnStartStop.Text = "Stop"
@@ -133,7 +130,7 @@ Public Class frmStopwatch
         Dim ST As Integer                       'Total time in seconds
 
         'Convert seconds to hours
-        HT = CInt(T \ 3600)
+        HT = T \ 3600
         'Find remainder in seconds and convert to minutes
         MT = (T - (HT * 3600)) \ 60
         'Find remaining minutes and convert to seconds
@@ -162,9 +159,7 @@ Public Class frmStopwatch
         CurrentTime = Now
 
         'Calculate total time since timer was started
-        TotalTime = CInt(DateDiff(DateInterval.Second, StartTime, CurrentTime, _
-          Microsoft.VisualBasic.FirstDayOfWeek.Sunday, _
-          Microsoft.VisualBasic.FirstWeekOfYear.Jan1))
+        TotalTime = CInt(DateDiff(DateInterval.Second, StartTime, CurrentTime))
 
         'Calculate running time
         RunningTime = TotalTime - StoppedTime
