@@ -57,16 +57,13 @@ Public Class Form1
     End Sub
 
     Private Sub btnlap_Click(sender As System.Object, e As System.EventArgs) Handles btnlap.Click
-        Dim str As String = lblcnt.Text + vbCrLf
-        RichTextBox1.AppendText(str)
+        RichTextBox1.AppendText(lblcnt.Text + vbCrLf)
         RichTextBox1.AppendText(Date.Now & vbCrLf)
     End Sub
     ''' <summary>
     ''' Shared, so it sets TopMost on the default Form1 instance, not on Me.
     ''' </summary>
-    Public Shared Sub SetTopMost(NumLock As Boolean)
-        Dim Value As Boolean
-        Value = NumLock
+    Public Shared Sub SetTopMost(Value As Boolean)
         Form1.TopMost = Value
     End Sub
 
@@ -75,9 +72,9 @@ Public Class Form1
     ''' screen X 300 gives Left 260.
     ''' </summary>
     Private Sub Timer2_Tick(sender As System.Object, e As System.EventArgs) Handles Timer2.Tick
-        k = MousePosition
-        Me.Left = k.X - n
-        Me.Top = k.Y - 5
+        cursorPos = MousePosition
+        Me.Left = cursorPos.X - grabX
+        Me.Top = cursorPos.Y - 5
         If Cursor.Current = Windows.Forms.Cursors.HSplit Then
             If (MouseButtons And MouseButtons.Right) = MouseButtons.Right Then
                 Timer2.Enabled = False
@@ -87,7 +84,7 @@ Public Class Form1
     End Sub
 
     Private Sub Form1_MouseDown(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseDown
-        n = e.X
+        grabX = e.X
         Timer2.Enabled = True
     End Sub
 
