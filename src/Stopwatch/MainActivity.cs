@@ -27,7 +27,7 @@ namespace StopWatch
             SetContentView(Resource.Layout.Main);
 
             timer = new Timer(1);
-            lastTotalTimeSpan = new TimeSpan(0L);
+            lastTotalTimeSpan = TimeSpan.Zero;
             textView1 = FindViewById<TextView>(Resource.Id.textView1);
             button1 = FindViewById<Button>(Resource.Id.button1);
             button2 = FindViewById<Button>(Resource.Id.button2);
@@ -43,7 +43,7 @@ namespace StopWatch
                     if (startDateTime == default(DateTime))
                     {
                         timer.Enabled = false;
-                        totalTimeSpan = new TimeSpan(0L);
+                        totalTimeSpan = TimeSpan.Zero;
                     }
                     else
                     {
@@ -88,7 +88,7 @@ namespace StopWatch
 
             button2.Click += (sender, e) =>
             {
-                lastTotalTimeSpan = new TimeSpan(0L);
+                lastTotalTimeSpan = TimeSpan.Zero;
                 textView1.Text = "00:00:00.000";
                 button2.Enabled = false;
             };
