@@ -18,7 +18,7 @@ namespace TimerStopWatch
     public partial class App : Application
     {
         /// <summary>
-        /// Not read or written in the code shown.
+        /// Not read or written anywhere in the app.
         /// </summary>
         public string AppDataObject;
 
@@ -177,13 +177,13 @@ namespace TimerStopWatch
                 if (settings != null)
                 {
                     ZennelixSettings DeseredApp = settings.DeserializeSerializeXml<ZennelixSettings>();
-                    ((MainPage)((ContentControl)RootFrame).Content).chkPreventLock.IsChecked = DeseredApp.Lock;
-                    ((MainPage)((ContentControl)RootFrame).Content).chkRunLocked.IsChecked = DeseredApp.RunWhenLocked;
-                    ((MainPage)((ContentControl)RootFrame).Content).chkVibrate.IsChecked = DeseredApp.Vibrate;
-                    ((MainPage)((ContentControl)RootFrame).Content).HR = DeseredApp.HR;
-                    ((MainPage)((ContentControl)RootFrame).Content).Min = DeseredApp.Min;
-                    ((MainPage)((ContentControl)RootFrame).Content).Sec = DeseredApp.Sec;
-                    ((MainPage)((ContentControl)RootFrame).Content).Multi = DeseredApp.Multi;
+                    ((MainPage)RootFrame.Content).chkPreventLock.IsChecked = DeseredApp.Lock;
+                    ((MainPage)RootFrame.Content).chkRunLocked.IsChecked = DeseredApp.RunWhenLocked;
+                    ((MainPage)RootFrame.Content).chkVibrate.IsChecked = DeseredApp.Vibrate;
+                    ((MainPage)RootFrame.Content).HR = DeseredApp.HR;
+                    ((MainPage)RootFrame.Content).Min = DeseredApp.Min;
+                    ((MainPage)RootFrame.Content).Sec = DeseredApp.Sec;
+                    ((MainPage)RootFrame.Content).Multi = DeseredApp.Multi;
                     ((MainPage)((ContentControl)RootFrame).Content).TrialCount = DeseredApp.TrialCount;
                     // Idle detection is only ever disabled here, never turned back on, so clearing
                     // a checkbox takes effect in this method only for modes not already disabled
@@ -192,15 +192,14 @@ namespace TimerStopWatch
                 }
                 else
                 {
-                    ((MainPage)((ContentControl)RootFrame).Content).HR = 12;
-                    ((MainPage)((ContentControl)RootFrame).Content).Min = 59;
-                    ((MainPage)((ContentControl)RootFrame).Content).Sec = 59;
+                    ((MainPage)RootFrame.Content).HR = 12;
+                    ((MainPage)RootFrame.Content).Min = 59;
+                    ((MainPage)RootFrame.Content).Sec = 59;
                     BackGroundFunctions.LockingScreen(true, true);
                 }
             }
-            catch (Exception ex)
+            catch
             {
-                string er = ex.Message;
             }
         }
 
@@ -220,14 +219,14 @@ namespace TimerStopWatch
         /// </summary>
         void RootFrame_Obscured(object sender, ObscuredEventArgs e)
         {
-            if (((MainPage)((ContentControl)RootFrame).Content).stopwatchTimer.IsEnabled)
+            if (((MainPage)RootFrame.Content).stopwatchTimer.IsEnabled)
             {
-                ((MainPage)((ContentControl)RootFrame).Content).stopwatchTimer.Stop();
+                ((MainPage)RootFrame.Content).stopwatchTimer.Stop();
                 ReStartstopwatchTimer = true;
             }
-            if (((MainPage)((ContentControl)RootFrame).Content).timer.IsEnabled)
+            if (((MainPage)RootFrame.Content).timer.IsEnabled)
             {
-                ((MainPage)((ContentControl)RootFrame).Content).PauseTimer = true;
+                ((MainPage)RootFrame.Content).PauseTimer = true;
                 // The countdown timer keeps ticking while paused; only its display is frozen, so
                 // on resume it jumps to the wall-clock position.
                 Restarttimer = true;
@@ -239,12 +238,12 @@ namespace TimerStopWatch
         {
             if (ReStartstopwatchTimer)
             {
-                ((MainPage)((ContentControl)RootFrame).Content).stopwatchTimer.Start();
+                ((MainPage)RootFrame.Content).stopwatchTimer.Start();
                 ReStartstopwatchTimer = false;
             }
             if (Restarttimer)
             {
-                ((MainPage)((ContentControl)RootFrame).Content).PauseTimer = false;
+                ((MainPage)RootFrame.Content).PauseTimer = false;
                 Restarttimer = false;
             }
         }
@@ -281,13 +280,13 @@ namespace TimerStopWatch
             {
                 ZennelixSettings settings = new ZennelixSettings()
                 {
-                    Lock = (bool)((MainPage)((ContentControl)RootFrame).Content).chkPreventLock.IsChecked,
-                    RunWhenLocked = (bool)((MainPage)((ContentControl)RootFrame).Content).chkRunLocked.IsChecked,
-                    Vibrate = (bool)((MainPage)((ContentControl)RootFrame).Content).chkVibrate.IsChecked,
-                    HR = ((MainPage)((ContentControl)RootFrame).Content).Th.SelectedIndex,
-                    Min = ((MainPage)((ContentControl)RootFrame).Content).Tm.SelectedIndex,
-                    Sec = ((MainPage)((ContentControl)RootFrame).Content).TS.SelectedIndex,
-                    Multi = ((MainPage)((ContentControl)RootFrame).Content).Multi,
+                    Lock = (bool)((MainPage)RootFrame.Content).chkPreventLock.IsChecked,
+                    RunWhenLocked = (bool)((MainPage)RootFrame.Content).chkRunLocked.IsChecked,
+                    Vibrate = (bool)((MainPage)RootFrame.Content).chkVibrate.IsChecked,
+                    HR = ((MainPage)RootFrame.Content).Th.SelectedIndex,
+                    Min = ((MainPage)RootFrame.Content).Tm.SelectedIndex,
+                    Sec = ((MainPage)RootFrame.Content).TS.SelectedIndex,
+                    Multi = ((MainPage)RootFrame.Content).Multi,
                     TrialCount = ((MainPage)((ContentControl)RootFrame).Content).TrialCount,
                 };
                 SaveDataToIsolatedStorage("ZennelixTimer.txt", settings.SerializeToXML());
