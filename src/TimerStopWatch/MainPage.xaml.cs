@@ -33,7 +33,7 @@ namespace TimerStopWatch
         public DateTime? startTime { get; set; }
         private bool StartAll;
         public DateTime TimerStartTime { get; set; }
-        private TimerData t;
+        private TimerData timerData;
         private TimerSeter TmillSP;
         private TimerSeter TmSP;
         private TimerSeter TSSP;
@@ -50,9 +50,9 @@ namespace TimerStopWatch
         public MainPage()
         {
             InitializeComponent();
-            this.t = new TimerData();
+            this.timerData = new TimerData();
 
-            base.DataContext = t;
+            DataContext = timerData;
             this.timer = new DispatcherTimer();
             // The countdown ticks once per second and the stopwatch every 100 ms, matching the
             // smallest unit each one shows.
@@ -93,7 +93,7 @@ namespace TimerStopWatch
         }
 
         /// <summary>
-        /// Starts the countdown from the wheels; StartTimer2 is the set time, in the wheels'
+        /// Starts the countdown from the wheels; CountdownTime is the set time, in the wheels'
         /// encoding that timer_Tick reads back.
         /// </summary>
         private void btnStart_Click(object sender, RoutedEventArgs e)
@@ -104,7 +104,7 @@ namespace TimerStopWatch
                 HR = Th.SelectedIndex;
                 Min = Tm.SelectedIndex;
                 Sec = TS.SelectedIndex;
-                StartTimer2 = new TimeSpan(12 - HR, 59 - Min, 59 - Sec);
+                CountdownTime = new TimeSpan(12 - HR, 59 - Min, 59 - Sec);
                 TimerStartTime = DateTime.Now;
                 this.timer.Start();
             }
@@ -112,7 +112,7 @@ namespace TimerStopWatch
 
         private void btnspReset_Click(object sender, RoutedEventArgs e)
         {
-            SPReset(); ;
+            SPReset();
         }
 
 
@@ -128,17 +128,17 @@ namespace TimerStopWatch
                 {
                     this.stopwatchTimer.Stop();
                     VisualStateManager.GoToState(this, "SpStop", true);
-                    (btnspStart).Content = AppResources.Start;
+                    btnspStart.Content = AppResources.Start;
 
                 }
                 else
                 {
                     SPReset();
-                    this.startTime = new DateTime?(DateTime.Now);
+                    this.startTime = DateTime.Now;
 
                     this.stopwatchTimer.Start();
                     VisualStateManager.GoToState(this, "SpStart", true);
-                    (btnspStart).Content = AppResources.Stop;
+                    btnspStart.Content = AppResources.Stop;
 
 
                 }
@@ -338,30 +338,28 @@ namespace TimerStopWatch
         /// </summary>
         private void stopwatchTimer_Tick(object sender, EventArgs e)
         {
-            int z, y, x;
+            int tenths, minutesIndex, hours;
 
-            // Milliseconds / 100 is integer division before the conversion to double, so the value
-            // is already truncated to 0..9 and Math.Round has no effect.
-            z = Convert.ToInt32(Math.Round
-         (Convert.ToDouble(DateTime.Now.Subtract(this.startTime.Value).Milliseconds / 100)));
+            // Integer division truncates the milliseconds to tenths, 0 to 9.
+            tenths = DateTime.Now.Subtract(this.startTime.Value).Milliseconds / 100;
 
-            if (z == 0)
+            if (tenths == 0)
             {
                 // On a tenths wrap back to 0 the list is flagged to reset before it is positioned
                 // at 9 again.
                 TmillSP.Reset = true;
             }
-            TmillSP.SetPos(9 - z, 0);
+            TmillSP.SetPos(9 - tenths, 0);
 
 
             TSSP.SetPos(59 - DateTime.Now.Subtract(startTime.Value).Seconds, 0);
-            y = 99 - DateTime.Now.Subtract(startTime.Value).Minutes;
-            x = DateTime.Now.Subtract(startTime.Value).Hours;
-            if (x > 0)
+            minutesIndex = 99 - DateTime.Now.Subtract(startTime.Value).Minutes;
+            hours = DateTime.Now.Subtract(startTime.Value).Hours;
+            if (hours > 0)
             {
-                y = 99 - (DateTime.Now.Subtract(startTime.Value).Minutes + (x * 60));
+                minutesIndex = 99 - (DateTime.Now.Subtract(startTime.Value).Minutes + (hours * 60));
             }
-            TmSP.SetPos(y, 0);
+            TmSP.SetPos(minutesIndex, 0);
 
             // Minutes index 0 means 99 minutes have elapsed, the list's limit, so the stopwatch
             // stops itself there.
@@ -369,7 +367,7 @@ namespace TimerStopWatch
             {
                 this.stopwatchTimer.Stop();
                 VisualStateManager.GoToState(this, "SpStop", true);
-                (btnspStart).Content = AppResources.Start;
+                btnspStart.Content = AppResources.Start;
             }
 
         }
@@ -377,16 +375,16 @@ namespace TimerStopWatch
 
 
         /// <summary>
-        /// Counts down from the value in StartTimer2 by wall-clock difference rather than tick
+        /// Counts down from the value in CountdownTime by wall-clock difference rather than tick
         /// counts, so a late or skipped tick does not lose time.
         /// </summary>
         private void timer_Tick(object sender, EventArgs e)
         {
 
             TimeSpan timerTime = DateTime.Now.Subtract(TimerStartTime);
-            int numSecond = 59 - StartTimer2.Subtract(timerTime).Seconds;
-            int numMinutes = 59 - StartTimer2.Subtract(timerTime).Minutes;
-            int numHour = 12 - StartTimer2.Subtract(timerTime).Hours;
+            int numSecond = 59 - CountdownTime.Subtract(timerTime).Seconds;
+            int numMinutes = 59 - CountdownTime.Subtract(timerTime).Minutes;
+            int numHour = 12 - CountdownTime.Subtract(timerTime).Hours;
 
             if (!PauseTimer)
             {
@@ -394,7 +392,7 @@ namespace TimerStopWatch
                 Tm.SetPos(numMinutes, 0);
                 Th.SetPos(numHour, 0);
             }
-            // Index 12/59/59 is the list's zero position, reached when StartTimer2 minus elapsed
+            // Index 12/59/59 is the list's zero position, reached when CountdownTime minus elapsed
             // time is zero; at that point the alarm fires once, because the timer is stopped.
             if (numHour == 12 && numMinutes == 59 && numSecond >= 59)
             {
@@ -418,7 +416,7 @@ namespace TimerStopWatch
         public int Multi { get; set; }
         public bool PauseTimer { get; set; }
         public int Sec { get; set; }
-        public TimeSpan StartTimer2 { get; set; }
+        public TimeSpan CountdownTime { get; set; }
 
         public int TrialCount { get; set; }
     }
