@@ -18,13 +18,13 @@ namespace TimerStopWatch
 
         public DispatcherTimer stopwatchTimer;
 
-        private string _CurrentTim = "00:00.0";
+        private string _CurrentTime = "00:00.0";
 
         public MultiTimer()
         {
             InitializeComponent();
 
-            this.Loaded += (new RoutedEventHandler(MultiTimer_Loaded));
+            this.Loaded += new RoutedEventHandler(MultiTimer_Loaded);
         }
 
         private void Grid_MouseLeftButtonUp(object sender, MouseButtonEventArgs e)
@@ -100,8 +100,8 @@ namespace TimerStopWatch
         private void stopwatchTimer_Tick(object sender, EventArgs e)
         {
             // Integer division truncates milliseconds to tenths: 987 ms gives 9.
-            int iSM = Convert.ToInt32(Math.Round(Convert.ToDouble(((DateTime.Now.Subtract(startTime.Value).Milliseconds) / 100))));
-            string sSM = (iSM.ToString().Length == 1) ? iSM.ToString() : iSM.ToString();
+            int iSM = DateTime.Now.Subtract(startTime.Value).Milliseconds / 100;
+            string sSM = iSM.ToString();
 
             // Seconds and minutes pad to two digits; 5 s shows as "05".
             string sS = (DateTime.Now.Subtract(startTime.Value).Seconds.ToString().Length == 1) ? "0" + DateTime.Now.Subtract(startTime.Value).Seconds.ToString() : DateTime.Now.Subtract(startTime.Value).Seconds.ToString();
@@ -125,11 +125,11 @@ namespace TimerStopWatch
         {
             get
             {
-                return _CurrentTim;
+                return _CurrentTime;
             }
             set
             {
-                _CurrentTim = value;
+                _CurrentTime = value;
 
                 RaisePropertyChanged("CurrentTime");
             }
