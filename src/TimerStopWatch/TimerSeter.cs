@@ -26,15 +26,15 @@ namespace TimerStopWatch
 
         public event EventHandler<EventArgs> SelectedIndexEvent;
         public DispatcherTimer setterTimer;
-        private DispatcherTimer tHr;
+        private DispatcherTimer settleTimer;
 
-        private void _HR_ManipulationStarted(object sender, ManipulationStartedEventArgs e)
+        private void AssociatedObject_ManipulationStarted(object sender, ManipulationStartedEventArgs e)
         {
             // Starting only when idle keeps repeated manipulation events from restarting the
             // settle check.
-            if (tHr.IsEnabled == false)
+            if (settleTimer.IsEnabled == false)
             {
-                tHr.Start();
+                settleTimer.Start();
             }
         }
 
@@ -42,8 +42,8 @@ namespace TimerStopWatch
         {
             // Stop then Start restarts the 100 ms interval, so the settle check runs a full tick
             // after release.
-            tHr.Stop();
-            tHr.Start();
+            settleTimer.Stop();
+            settleTimer.Start();
         }
 
         private void AssociatedObject_MouseLeftButtonDown(object sender, MouseButtonEventArgs e)
@@ -51,14 +51,14 @@ namespace TimerStopWatch
             AssociatedObject.CaptureMouse();
             // A touch halts any snapping animation so the finger takes over the wheel.
             setterTimer.Stop();
-            tHr.Stop();
+            settleTimer.Stop();
         }
 
         private void AssociatedObject_MouseLeftButtonUp(object sender, MouseButtonEventArgs e)
         {
             AssociatedObject.ReleaseMouseCapture();
-            tHr.Stop();
-            tHr.Start();
+            settleTimer.Stop();
+            settleTimer.Start();
         }
 
         private void callEvents(EventHandler<EventArgs> SelectedIndexEvent)
@@ -69,26 +69,26 @@ namespace TimerStopWatch
             }
         }
 
-        public string lastTickHR { get; set; }
+        public string lastTickOffset { get; set; }
 
         private double GetPos(double Pos)
         {
             // Rounds to the nearest row: offset 200 gives 200 / 90 = 2.22, row 2, snap target 180.
-            int t = Convert.ToInt32(Math.Round(Convert.ToDouble(((Math.Round(Pos)) / 90))));
+            int row = Convert.ToInt32(Math.Round(Math.Round(Pos) / 90));
 
-            SelectedIndex = t;
-            return Convert.ToDouble(t * 90);
+            SelectedIndex = row;
+            return row * 90;
         }
 
         public bool Reset { get; set; }
 
         protected override void OnAttached()
         {
-            tHr = new DispatcherTimer();
+            settleTimer = new DispatcherTimer();
             // Settle check: the wheel counts as stopped once two ticks 100 ms apart read the same
             // offset.
-            tHr.Interval = new TimeSpan(0, 0, 0, 0, 100);
-            tHr.Tick += new EventHandler(tHr_Tick);
+            settleTimer.Interval = new TimeSpan(0, 0, 0, 0, 100);
+            settleTimer.Tick += new EventHandler(settleTimer_Tick);
 
             setterTimer = new DispatcherTimer();
             // Drives the easing animation toward setterPos.
@@ -97,18 +97,18 @@ namespace TimerStopWatch
 
             AssociatedObject.MouseLeftButtonDown += new MouseButtonEventHandler(AssociatedObject_MouseLeftButtonDown);
             AssociatedObject.MouseLeftButtonUp += new MouseButtonEventHandler(AssociatedObject_MouseLeftButtonUp);
-            AssociatedObject.ManipulationStarted += new EventHandler<ManipulationStartedEventArgs>(_HR_ManipulationStarted);
+            AssociatedObject.ManipulationStarted += new EventHandler<ManipulationStartedEventArgs>(AssociatedObject_ManipulationStarted);
             AssociatedObject.ManipulationCompleted += new EventHandler<ManipulationCompletedEventArgs>(AssociatedObject_ManipulationCompleted);
             base.OnAttached();
         }
 
         protected override void OnDetaching()
         {
-            tHr.Stop();
+            settleTimer.Stop();
             setterTimer.Stop();
             AssociatedObject.MouseLeftButtonDown -= new MouseButtonEventHandler(AssociatedObject_MouseLeftButtonDown);
             AssociatedObject.MouseLeftButtonUp -= new MouseButtonEventHandler(AssociatedObject_MouseLeftButtonUp);
-            AssociatedObject.ManipulationStarted -= new EventHandler<ManipulationStartedEventArgs>(_HR_ManipulationStarted);
+            AssociatedObject.ManipulationStarted -= new EventHandler<ManipulationStartedEventArgs>(AssociatedObject_ManipulationStarted);
             AssociatedObject.ManipulationCompleted -= new EventHandler<ManipulationCompletedEventArgs>(AssociatedObject_ManipulationCompleted);
             base.OnDetaching();
         }
@@ -123,7 +123,7 @@ namespace TimerStopWatch
         {
             SelectedIndex = Pos;
             // offset shifts the target away from the exact row boundary.
-            setterPos = Convert.ToDouble(Pos * 90) + offset;
+            setterPos = Pos * 90 + offset;
             setterTimer.Start();
         }
 
@@ -173,20 +173,20 @@ namespace TimerStopWatch
             VerticalOffset = AssociatedObject.VerticalOffset + (setterPos - AssociatedObject.VerticalOffset) * .09;
         }
 
-        private void tHr_Tick(object sender, EventArgs e)
+        private void settleTimer_Tick(object sender, EventArgs e)
         {
             // Offsets are compared as strings; an unchanged value across ticks means scrolling has
             // stopped.
-            if (lastTickHR == AssociatedObject.VerticalOffset.ToString())
+            if (lastTickOffset == AssociatedObject.VerticalOffset.ToString())
             {
-                tHr.Stop();
+                settleTimer.Stop();
                 setterTimer.Stop();
                 // Snaps to the nearest row and animates there.
                 setterPos = GetPos(AssociatedObject.VerticalOffset);
                 setterTimer.Start();
             }
 
-            lastTickHR = AssociatedObject.VerticalOffset.ToString();
+            lastTickOffset = AssociatedObject.VerticalOffset.ToString();
         }
 
         //fix the scrollview to the this offset.
