@@ -88,11 +88,9 @@ namespace TimerStopWatch
         /// </summary>
         public static void Vibrate(CheckBox chkVibrate)
         {
-            TimeSpan vibrateDuration;
             if (chkVibrate.IsChecked.Value)
             {
-                vibrateDuration = new TimeSpan(0, 0, 3);
-                vc.Start(vibrateDuration);
+                vc.Start(new TimeSpan(0, 0, 3));
             }
         }
         internal static void VibrateStop()
