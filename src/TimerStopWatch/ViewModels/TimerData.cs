@@ -68,7 +68,7 @@ namespace TimerStopWatch.ViewModels
             Hours.Add("");
 
             // -1 never matches a Count, so the first AddMutiClass always resizes.
-            LastInt = -1;
+            LastCount = -1;
         }
 
         public void AddMutiClass(int Count)
@@ -76,7 +76,7 @@ namespace TimerStopWatch.ViewModels
             int LastMulti = MultiTimer.Count;
 
             // Only resizes when Count changed, preserving running timers.
-            if (LastInt != Count)
+            if (LastCount != Count)
             {
                 if (Count < LastMulti)
                 {
@@ -100,7 +100,7 @@ namespace TimerStopWatch.ViewModels
                 }
             }
 
-            LastInt = Count;
+            LastCount = Count;
         }
 
         public event PropertyChangedEventHandler PropertyChanged;
@@ -125,7 +125,7 @@ namespace TimerStopWatch.ViewModels
             }
         }
 
-        public int LastInt { get; set; }
+        public int LastCount { get; set; }
 
         public ObservableCollection<string> Minutes
         {
